@@ -383,12 +383,6 @@ Public Class ThatIPForm
             row = row + 1
         Next
 
-        For i = 0 To 19
-            If IpList.Rows(i).Cells(0).Value = "" Then
-                IpList.Rows(i).Cells.Clear()
-            End If
-        Next
-
         ' Return keeps the normal path from falling into the error label.
         Return
 LocalHandler:
