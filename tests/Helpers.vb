@@ -1,11 +1,21 @@
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
-' The steps the tests share: the main window as the program opens it, and the answers to the
-' message boxes that the code shows.
+' The steps the tests share: the main window as the program opens it, on an adapters file that the
+' WMI stand-in reads, and the answers to the message boxes that the code shows.
 Module Helpers
-    ' Opens the main window, answering the update check at its start. Unless told to keep them,
-    ' the stored sites are emptied first.
-    Function Open(Optional ByVal keepSites As Boolean = False) As ThatIPForm
+    Public Const Intel As String = "Intel(R) Ethernet Connection I219-LM"
+    Public ReadOnly Adapters As String = Path.Combine(Path.GetTempPath(), "thatip-tests-adapters.txt")
+    Public ReadOnly SampleAdapters As String() = {
+        "Cisco AnyConnect Secure Mobility Client Virtual Miniport Adapter" & vbTab & "00:05:9A:3C:7A:00" & vbTab & "TRUE" & vbTab & "TRUE" & vbTab & vbTab & vbTab & vbTab,
+        "Broadcom 802.11ac Network Adapter" & vbTab & "3C:A0:67:44:55:66" & vbTab & "TRUE" & vbTab & "TRUE" & vbTab & vbTab & vbTab & vbTab,
+        "Hyper-V Virtual Ethernet Adapter" & vbTab & "00:15:5D:01:02:03" & vbTab & "TRUE" & vbTab & "TRUE" & vbTab & vbTab & vbTab & vbTab,
+        Intel & vbTab & "8C:EC:4B:11:22:33" & vbTab & "TRUE" & vbTab & "TRUE" & vbTab & vbTab & vbTab & vbTab}
+
+    ' Opens the main window on the given adapters, answering the update check at its start. Unless
+    ' told to keep them, the stored sites are emptied first.
+    Function Open(Optional ByVal adapterLines As String() = Nothing, Optional ByVal keepSites As Boolean = False) As ThatIPForm
+        File.WriteAllLines(Adapters, If(adapterLines, SampleAdapters))
+        Environment.SetEnvironmentVariable("THATIP_ADAPTERS", Adapters)
         If Not keepSites Then
             For Each list In {Global.ThatIP.My.Settings.site, Global.ThatIP.My.Settings.ip, Global.ThatIP.My.Settings.subnet_mask,
                               Global.ThatIP.My.Settings.default_gateway, Global.ThatIP.My.Settings.dns_1, Global.ThatIP.My.Settings.dns_2}
@@ -17,6 +27,11 @@ Module Helpers
             form.Show()
         End Using
         Return form
+    End Function
+
+    ' The adapters file as the WMI stand-in left it, one array of fields an adapter.
+    Function AdapterFields() As String()()
+        Return File.ReadAllLines(Adapters).Select(Function(line) line.Split(ControlChars.Tab)).ToArray()
     End Function
 
     ' Raises a control's event as a click or a key would, through its protected On... method.
