@@ -134,6 +134,7 @@ Public Class ThatIPForm
         ' added.
         On Error Resume Next
         NicComboBox.Items.Clear()
+        NicComboBox.Tag = New Hashtable
         Dim objWMIService As Object
         objWMIService = GetObject("winmgmts:{impersonationLevel=impersonate}!\\.\root\cimv2")
         Dim objItems As Object
@@ -146,9 +147,9 @@ Public Class ThatIPForm
                 ' "AnyConnect" are skipped.
                 If InStr(objItem.Description, "AnyConnect") <= 0 Then
                     NicComboBox.Items.Add(objItem.Description)
-                    ' Tag keeps only the MAC address of the last adapter added; RestartNIC
-                    ' compares against this value.
-                    NicComboBox.Tag = objItem.MACAddress
+                    ' Tag keeps the MAC address of each adapter added, by description; RestartNIC
+                    ' compares against that of the selected one.
+                    NicComboBox.Tag(objItem.Description) = objItem.MACAddress
                 End If
             Next
 
@@ -251,7 +252,7 @@ Public Class ThatIPForm
         Dim SubnetMask() = {IpList.Rows(selectedIPIndex).Cells(3).Value}
         Dim GateWay() = {IpList.Rows(selectedIPIndex).Cells(4).Value}
         Dim GateWayMetric() = {1}
-        Dim dns() = {IpList.Rows(selectedIPIndex).Cells(5).Value, IpList.Rows(selectedIPIndex).Cells(6).Value}
+        Dim dns() = {IpList.Rows(selectedIPIndex).Cells(5).Value, IpList.Rows(selectedIPIndex).Cells(6).Value}.Where(Function(server) server <> "").ToArray()
         Dim objWMIService As Object
         objWMIService = GetObject("winmgmts:{impersonationLevel=impersonate}!\\.\root\cimv2")
         Dim objItems As Object
@@ -264,13 +265,17 @@ Public Class ThatIPForm
                 ' address.
                 If objItem.Description = NicComboBox.SelectedItem Then
                     Try
-                        objItem.EnableStatic(IPAddress, SubnetMask)
+                        ' WMI reports a failure by its return value: 0 or 1 is success.
+                        Dim result = objItem.EnableStatic(IPAddress, SubnetMask)
+                        If result > 1 Then Throw New Exception("EnableStatic failed with error " & result & ".")
                         If Not IpList.Rows(selectedIPIndex).Cells(4).Value = "" Then
-                            objItem.SetGateways(GateWay)
+                            result = objItem.SetGateways(GateWay)
+                            If result > 1 Then Throw New Exception("SetGateways failed with error " & result & ".")
                         End If
-                        ' Both DNS entries are passed whenever either one is filled in.
+                        ' The DNS entries that are filled in are passed whenever either one is.
                         If Not IpList.Rows(selectedIPIndex).Cells(5).Value = "" Or Not IpList.Rows(selectedIPIndex).Cells(6).Value = "" Then
-                            objItem.SetDNSServerSearchOrder(dns)
+                            result = objItem.SetDNSServerSearchOrder(dns)
+                            If result > 1 Then Throw New Exception("SetDNSServerSearchOrder failed with error " & result & ".")
                         End If
                     Catch
                         MsgBox(Err.Description & " (Make sure you're using a unique static IP and that you're running the app as admin.)")
@@ -289,10 +294,12 @@ Public Class ThatIPForm
             Dim objItem As Object
             For Each objItem In objItems
                 ' Called with no argument, this clears the static DNS list before addressing
-                ' switches back to automatic. It applies to every IP-enabled adapter, not just the
-                ' selected one.
-                objItem.SetDNSServerSearchOrder()
-                objItem.EnableDHCP()
+                ' switches back to automatic, on the selected adapter alone.
+                If objItem.Description = NicComboBox.SelectedItem Then
+                    objItem.SetDNSServerSearchOrder()
+                    Dim result = objItem.EnableDHCP()
+                    If result > 1 Then MsgBox("EnableDHCP failed with error " & result & ". (Make sure you're running the app as admin.)")
+                End If
             Next
         End If
     End Function
@@ -312,9 +319,10 @@ Public Class ThatIPForm
         If objItems.Count > 0 Then
             Dim objItem As Object
             For Each objItem In objItems
-                If NicComboBox.Tag = objItem.MACAddress Then
+                If NicComboBox.Tag(NicComboBox.Text) = objItem.MACAddress Then
                     objItem.Disable()
-                    objItem.Enable()
+                    Dim result = objItem.Enable()
+                    If result <> 0 Then MsgBox("Enable failed with error " & result & ". (Make sure you're running the app as admin.)")
                 End If
             Next
         End If

@@ -4,7 +4,10 @@
 ' environment variable THATIP_ADAPTERS, one adapter a line, its fields separated by tabs:
 ' Description, MACAddress, enabled (TRUE or FALSE), DHCP (TRUE or FALSE), IP address, subnet
 ' mask, default gateway and DNS servers (comma-separated). Each change is written back to the file.
+' The methods return 0 when done, or, as WMI does, 70 (invalid IP address) for an address that is
+' none, and then change nothing.
 Imports System.IO
+Imports System.Net
 
 Module Wmi
 
@@ -42,35 +45,40 @@ Class WmiAdapter
         End Get
     End Property
 
-    Sub EnableStatic(ByVal addresses As Object(), ByVal masks As Object())
-        Change(3, "FALSE", String.Join(",", addresses), String.Join(",", masks))
-    End Sub
+    Function EnableStatic(ByVal addresses As Object(), ByVal masks As Object()) As Integer
+        Return If(Valid(addresses) And Valid(masks), Change(3, "FALSE", String.Join(",", addresses), String.Join(",", masks)), 70)
+    End Function
 
-    Sub SetGateways(ByVal gateways As Object())
-        Change(6, String.Join(",", gateways))
-    End Sub
+    Function SetGateways(ByVal gateways As Object()) As Integer
+        Return If(Valid(gateways), Change(6, String.Join(",", gateways)), 70)
+    End Function
 
-    ' With no servers the DNS list is cleared; empty entries are left out.
-    Sub SetDNSServerSearchOrder(Optional ByVal servers As Object() = Nothing)
-        Change(7, If(servers Is Nothing, "", String.Join(",", servers.Where(Function(server) server <> ""))))
-    End Sub
+    ' With no servers the DNS list is cleared.
+    Function SetDNSServerSearchOrder(Optional ByVal servers As Object() = Nothing) As Integer
+        Return If(servers Is Nothing, Change(7, ""), If(Valid(servers), Change(7, String.Join(",", servers)), 70))
+    End Function
 
     ' Back on DHCP the static address, mask and gateway no longer apply.
-    Sub EnableDHCP()
-        Change(3, "TRUE", "", "", "")
-    End Sub
+    Function EnableDHCP() As Integer
+        Return Change(3, "TRUE", "", "", "")
+    End Function
 
-    Sub Disable()
-        Change(2, "FALSE")
-    End Sub
+    Function Disable() As Integer
+        Return Change(2, "FALSE")
+    End Function
 
-    Sub Enable()
-        Change(2, "TRUE")
-    End Sub
+    Function Enable() As Integer
+        Return Change(2, "TRUE")
+    End Function
+
+    Private Function Valid(ByVal addresses As Object()) As Boolean
+        Return addresses.All(Function(address) IPAddress.TryParse(address, Nothing))
+    End Function
 
     ' Sets the fields from the given index on and writes every adapter back to the file.
-    Private Sub Change(ByVal index As Integer, ByVal ParamArray values As String())
+    Private Function Change(ByVal index As Integer, ByVal ParamArray values As String()) As Integer
         values.CopyTo(Fields, index)
         File.WriteAllLines(Environment.GetEnvironmentVariable("THATIP_ADAPTERS"), Adapters.Select(Function(adapter) String.Join(ControlChars.Tab, adapter.Fields)))
-    End Sub
+        Return 0
+    End Function
 End Class
