@@ -30,6 +30,7 @@ Public Class Version
                 bytes_to_read -= n
             End While
 
+            Directory.CreateDirectory(local_app_data_path)
             File.Create(local_app_data_path + "\thatip_version.txt").Dispose()
 
             Dim fs As New FileStream(local_app_data_path + "\thatip_version.txt", FileMode.OpenOrCreate, FileAccess.Write)
@@ -39,10 +40,10 @@ Public Class Version
             fs.Close()
 
             Dim reader As New IO.StreamReader(local_app_data_path + "\thatip_version.txt")
-            Dim new_version As Integer = reader.ReadToEnd.Replace(".", "").Substring(0, 4)
+            Dim new_version As New System.Version(reader.ReadToEnd)
             reader.Close()
 
-            If new_version > CInt(Application.ProductVersion.Replace(".", "")) Then
+            If new_version > New System.Version(Application.ProductVersion) Then
                 Dim result = MessageBox.Show("Would you like to download and install the new version?", "New Version Available", MessageBoxButtons.YesNo)
 
                 If result = DialogResult.No Then
@@ -60,7 +61,10 @@ Public Class Version
         client.Credentials = CredentialCache.DefaultCredentials
         Dim hypertext_property As String = "http://updates.example/downloads/ThatIP/ThatIP Installer.zip"
         client.DownloadFile(hypertext_property, My.Computer.FileSystem.SpecialDirectories.Temp.ToString() + "\ThatIP Installer.zip")
-        Process.Start(My.Computer.FileSystem.SpecialDirectories.Temp.ToString() + "\ThatIP Installer.zip\ThatIP Installer.exe")
+        Using installer = ZipFile.OpenRead(My.Computer.FileSystem.SpecialDirectories.Temp.ToString() + "\ThatIP Installer.zip")
+            installer.GetEntry("ThatIP Installer.exe").ExtractToFile(My.Computer.FileSystem.SpecialDirectories.Temp.ToString() + "\ThatIP Installer.exe", True)
+        End Using
+        Process.Start(My.Computer.FileSystem.SpecialDirectories.Temp.ToString() + "\ThatIP Installer.exe")
         Environment.Exit(0)
     End Sub
 End Class

@@ -7,13 +7,17 @@ Public Class UpdateTests
     Implements IDisposable
     Private ReadOnly Site As String = Path.Combine(Path.GetTempPath(), "thatip-tests-site")
     Private ReadOnly Downloads As String = Path.Combine(Site, "downloads", "ThatIP")
-    Private ReadOnly AppData As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "Velverix_Tech_LLC")
+    Private ReadOnly DataHome As String = Environment.GetEnvironmentVariable("XDG_DATA_HOME")
+    Private ReadOnly AppData As String
     Private ReadOnly Listener As New TcpListener(IPAddress.Loopback, 0)
     Private ReadOnly Proxy As IWebProxy = WebRequest.DefaultWebProxy
 
     Sub New()
-        ' The folder that the settings make when they are first saved.
-        Directory.CreateDirectory(AppData)
+        ' As at a first start: the local application data folder holds no folder of the company yet.
+        Dim fresh = Path.Combine(Path.GetTempPath(), "thatip-tests-data")
+        If Directory.Exists(fresh) Then Directory.Delete(fresh, True)
+        Environment.SetEnvironmentVariable("XDG_DATA_HOME", fresh)
+        AppData = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "Velverix_Tech_LLC")
         Directory.CreateDirectory(Downloads)
         Listener.Start()
         Task.Run(Sub() Stubs.UpdateSite.Serve(Listener, Site))
@@ -23,6 +27,7 @@ Public Class UpdateTests
     Sub Dispose() Implements IDisposable.Dispose
         Listener.Stop()
         WebRequest.DefaultWebProxy = Proxy
+        Environment.SetEnvironmentVariable("XDG_DATA_HOME", DataHome)
     End Sub
 
     ' Runs the update check against the given version, answering its questions, and returns them.
@@ -38,6 +43,7 @@ Public Class UpdateTests
     Sub AHigherVersionIsWrittenDownAndOffered()
         Assert.Equal({"Would you like to download and install the new version?"}, Check("1.0.1.0", DialogResult.No))
         Assert.Equal("1.0.1.0", File.ReadAllText(Path.Combine(AppData, "thatip_version.txt")))
+        Assert.Equal({"Would you like to download and install the new version?"}, Check("1.1", DialogResult.No))
     End Sub
 
     <Fact>
@@ -52,10 +58,13 @@ Public Class UpdateTests
     End Sub
 
     <Fact>
-    Sub YesDownloadsTheInstallerIntoTheTempFolder()
-        Dim installer = Path.Combine(Path.GetTempPath(), "ThatIP Installer.zip")
+    Sub YesDownloadsTheInstallerAndUnpacksItIntoTheTempFolder()
+        Dim installer = Path.Combine(Path.GetTempPath(), "ThatIP Installer.exe")
         File.Delete(installer)
-        File.WriteAllText(Path.Combine(Downloads, "ThatIP Installer.zip"), "installer")
+        Dim folder = Directory.CreateDirectory(Path.Combine(Site, "installer")).FullName
+        File.WriteAllText(Path.Combine(folder, "ThatIP Installer.exe"), "installer")
+        File.Delete(Path.Combine(Downloads, "ThatIP Installer.zip"))
+        Compression.ZipFile.CreateFromDirectory(folder, Path.Combine(Downloads, "ThatIP Installer.zip"))
         Check("1.0.1.0", DialogResult.Yes)
         Assert.Equal("installer", File.ReadAllText(installer))
     End Sub
