@@ -109,7 +109,7 @@ Public Class ThatIPForm
 
                         ' Static IP needs a site, address and mask; gateway and DNS may stay
                         ' empty.
-                        If IpList.Rows(d).Cells(1).Value IsNot Nothing And IpList.Rows(d).Cells(2).Value IsNot Nothing And IpList.Rows(d).Cells(3).Value IsNot Nothing Then
+                        If IpList.Rows(d).Cells(1).Value <> "" And IpList.Rows(d).Cells(2).Value <> "" And IpList.Rows(d).Cells(3).Value <> "" Then
                             SetIPButton.Enabled = True
                         Else
                             SetIPButton.Enabled = False
@@ -363,7 +363,7 @@ Public Class ThatIPForm
         'get the full data that in the Clipboard
         Dim s As String = Clipboard.GetText
         'split into lines
-        Dim lines() As String = s.Split(Environment.NewLine)
+        Dim lines() As String = s.TrimEnd(ControlChars.Cr, ControlChars.Lf).Split(Environment.NewLine)
         Dim cells() As String
         ' Pasting starts at the first selected cell; each clipboard line fills one row and tabs
         ' move to the next column.

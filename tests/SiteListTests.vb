@@ -112,6 +112,12 @@ Public Class SiteListTests
             Raise(form.IpList, "OnKeyDown", New KeyEventArgs(Keys.Control Or Keys.V))
             Assert.Equal({"Office", "192.0.2.10", Nothing}, RowValues(form, 0).Skip(1).Take(3))
             Assert.Equal({"Lab", "192.0.2.20", Nothing}, RowValues(form, 1).Skip(1).Take(3))
+
+            ' Copied cells end with a line break: the row below keeps its values.
+            Clipboard.SetText("Home" & vbTab & "192.0.2.30" & Environment.NewLine)
+            Raise(form.IpList, "OnKeyDown", New KeyEventArgs(Keys.Control Or Keys.V))
+            Assert.Equal("Home", form.IpList.Rows(0).Cells(1).Value)
+            Assert.Equal({"Lab", "192.0.2.20", Nothing}, RowValues(form, 1).Skip(1).Take(3))
         End Using
     End Sub
 End Class
