@@ -6,10 +6,10 @@ Public Class Version
     ''' Check for new version
     ''' </summary>
     Public Shared Sub Main()
-        Dim hypertext_property As String = "http://updates.example/downloads/ThatIP/version.html"
+        Dim version_url As String = "http://updates.example/downloads/ThatIP/version.html"
         Dim local_app_data_path = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) + "\Velverix_Tech_LLC"
         Try
-            Dim request As HttpWebRequest = WebRequest.Create(hypertext_property.ToString())
+            Dim request As HttpWebRequest = WebRequest.Create(version_url)
             request.UseDefaultCredentials = True
             request.PreAuthenticate = True
             request.Credentials = CredentialCache.DefaultCredentials
@@ -59,12 +59,12 @@ Public Class Version
         Dim client As New WebClient()
         client.UseDefaultCredentials = True
         client.Credentials = CredentialCache.DefaultCredentials
-        Dim hypertext_property As String = "http://updates.example/downloads/ThatIP/ThatIP Installer.zip"
-        client.DownloadFile(hypertext_property, My.Computer.FileSystem.SpecialDirectories.Temp.ToString() + "\ThatIP Installer.zip")
-        Using installer = ZipFile.OpenRead(My.Computer.FileSystem.SpecialDirectories.Temp.ToString() + "\ThatIP Installer.zip")
-            installer.GetEntry("ThatIP Installer.exe").ExtractToFile(My.Computer.FileSystem.SpecialDirectories.Temp.ToString() + "\ThatIP Installer.exe", True)
+        Dim installer_url As String = "http://updates.example/downloads/ThatIP/ThatIP Installer.zip"
+        client.DownloadFile(installer_url, My.Computer.FileSystem.SpecialDirectories.Temp + "\ThatIP Installer.zip")
+        Using installer = ZipFile.OpenRead(My.Computer.FileSystem.SpecialDirectories.Temp + "\ThatIP Installer.zip")
+            installer.GetEntry("ThatIP Installer.exe").ExtractToFile(My.Computer.FileSystem.SpecialDirectories.Temp + "\ThatIP Installer.exe", True)
         End Using
-        Process.Start(My.Computer.FileSystem.SpecialDirectories.Temp.ToString() + "\ThatIP Installer.exe")
+        Process.Start(My.Computer.FileSystem.SpecialDirectories.Temp + "\ThatIP Installer.exe")
         Environment.Exit(0)
     End Sub
 End Class
