@@ -1,7 +1,7 @@
 Imports System.Text.RegularExpressions
 Public Class ThatIPForm
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub ThatIPForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Version.Main()
 
@@ -15,7 +15,7 @@ Public Class ThatIPForm
             Dim dns_1 As String = ""
             Dim dns_2 As String = ""
             ' Empty DNS cells are saved as the word "blank" and turned back into empty cells here;
-            ' this must match the marker written in Form1_Close.
+            ' this must match the marker written in ThatIPForm_Close.
             If My.Settings.dns_1(o) <> "blank" Then
                 dns_1 = My.Settings.dns_1(o)
             End If
@@ -31,7 +31,7 @@ Public Class ThatIPForm
 
     End Sub
 
-    Private Sub Form1_Close(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Closing
+    Private Sub ThatIPForm_Close(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Closing
 
         My.Settings.site.Clear()
         My.Settings.ip.Clear()
@@ -70,7 +70,7 @@ Public Class ThatIPForm
         Dim response As Integer
         response = MessageBox.Show("Delete all entries?", "Delete All", MessageBoxButtons.YesNo)
         If response = vbYes Then
-            ' Clears the stored lists at once; Form1_Close rebuilds them from the grid anyway.
+            ' Clears the stored lists at once; ThatIPForm_Close rebuilds them from the grid anyway.
             My.Settings.site.Clear()
             My.Settings.ip.Clear()
             My.Settings.subnet_mask.Clear()
@@ -181,7 +181,7 @@ Public Class ThatIPForm
 
     Private Sub IpList_IPFormat(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles IpList.CellClick
 
-        Dim r As New System.Text.RegularExpressions.Regex("^(?:(?:25[0-5]|2[0-4]\d|[01]\d\d|\d?\d)(?(?=\.?\d)\.)){4}$")
+        Dim r As New Regex("^(?:(?:25[0-5]|2[0-4]\d|[01]\d\d|\d?\d)(?(?=\.?\d)\.)){4}$")
 
         ' Runs over every row on any cell click. A bad value is cleared, but only the IP column
         ' shows a message; mask, gateway and DNS cells are blanked silently.
